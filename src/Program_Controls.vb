@@ -4,8 +4,8 @@ Imports Newtonsoft.Json
 
 Public Class Program_Controls
     Private Shared Program_name As String = "STRUCT Assist Excel Addin"
-    Private Shared ReadOnly AppsJsonUrl As String = "https://updates.example/Installation-Files/main/Apps.json"
-    Public Shared zalmeRo_Application_Manager As String = "C:\Program Files (x86)\zalmeRo\Application Manager\zalmeRo Application Manager.exe"
+    Private Shared ReadOnly AppsJsonUrl As String = My.Settings.AppsJsonUrl
+    Public Shared zalmeRo_Application_Manager As String = My.Settings.zalmeRo_Application_Manager
     Public Shared current_version_string As String = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build
 
     Public Shared Sub UPDATE_Program()
