@@ -247,14 +247,14 @@ Public Class zalmeRo
                 For Each sheet As Excel.Worksheet In .Worksheets
                     If sheet.Name.StartsWith(My.Settings.INPUT_Prefix) Then
                         ' A sheet without an "Analysistype" name raises an error here. Its name is
-                        ' not written.
+                        ' not written, and it takes no row, so the list has no blank rows.
                         On Error Resume Next
                         Dim checkValue As String = sheet.Range("Analysistype").Value
                         If Err.Number = 0 Then
                             ws.Cells(startRow, 1).Value = sheet.Name
+                            startRow += 1
                         End If
                         On Error GoTo 0
-                        startRow += 1
                     End If
                 Next
 
