@@ -32,7 +32,6 @@ Public Class BasicTests
     <Fact>
     Public Sub Launch_STRUCT_Assist_starts_the_program_that_the_setting_names()
         Dim ribbon = Start(Sub(b) b.AddWorksheet("INPUT_1"))
-        Setting("STRUCT_Assist_Path", StandIn("STRUCT Assist"))
         ribbon.Button1.PerformClick()
         Pump(Function() Started().Contains("STRUCT Assist started"))
 
@@ -70,23 +69,14 @@ Public Class BasicTests
                   Name(sheet, "STATUS", "B3")
                   sheet.Visibility = XLWorksheetVisibility.Hidden
               End Sub)
-        Setting("STRUCT_Assist_Path", StandIn("STRUCT Assist"))
         Dim script As Microsoft.Office.Interop.Excel.Worksheet = App.ActiveSheet
         Dim input = App.ActiveWorkbook.Sheets("INPUT_A")
-        Dim flag As Object = Nothing
         Answer("OK")
         Dim progress As New zenbeBex.FrmProgress() With {.ScriptLines = New List(Of String) From {"START", "LAUNCH_STRUCTAssist > Yes > INPUT_A", "LAUNCH_STRUCTAssist > No > INPUT_X", "END"}}
         progress.Show()
-        ' The test plays STRUCT Assist: it reads the flag and writes STATUS = "DONE".
-        Pump(Function()
-                 If input.Range("STATUS").Value = "ANALYSING" Then
-                     flag = input.Range("SDPBi_End").Value
-                     input.Range("STATUS").Value = "DONE"
-                 End If
-                 Return progress.OKButton.Enabled
-             End Function)
+        Pump(Function() Analysed() IsNot Nothing AndAlso progress.OKButton.Enabled)
         progress.Close()
-        Assert.Equal("Yes", flag)
+        Assert.Equal({"INPUT_A Yes"}, Runs)
         Assert.Equal("No", input.Range("SDPBi_End").Value)
         Assert.Equal(Microsoft.Office.Interop.Excel.XlSheetVisibility.xlSheetVisible, input.Visible)
         Assert.Equal({"SUCCESS", "SUCCESS", "ERROR", "SUCCESS"}, {1, 2, 3, 4}.Select(Function(r) script.Cells(r, 2).Value))

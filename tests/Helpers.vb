@@ -27,6 +27,8 @@ Module Helpers
         End Using
         Messages.Clear()
         replies.Clear()
+        Runs.Clear()
+        Setting("STRUCT_Assist_Path", StandIn("STRUCT Assist"))
         Return New zenbeBex.zalmeRo()
     End Function
 
@@ -55,6 +57,22 @@ Module Helpers
 
     Function Started() As String
         Return If(IO.File.Exists(StartedLog), IO.File.ReadAllText(StartedLog), "")
+    End Function
+
+    Public ReadOnly Runs As New List(Of String)
+
+    ''' <summary>
+    ''' Plays STRUCT Assist: notes each sheet whose STATUS (B3) is ANALYSING, with its close flag
+    ''' (B2) and its section (M4), and writes STATUS = "DONE".
+    ''' </summary>
+    Function Analysed() As List(Of String)
+        For Each sheet As Excel.Worksheet In App.ActiveWorkbook.Worksheets
+            If Equals(sheet.Cells(3, 2).Value, "ANALYSING") Then
+                Runs.Add(Trim(sheet.Name & " " & sheet.Cells(2, 2).Value & " " & sheet.Cells(4, 13).Value))
+                sheet.Cells(3, 2).Value = "DONE"
+            End If
+        Next
+        Return Runs
     End Function
 
     ''' <summary>A sheet-level name, as the INPUT files define theirs.</summary>

@@ -289,7 +289,13 @@ Namespace Microsoft.Office.Interop.Excel
                 If Not String.Equals(value, XL.Name, StringComparison.OrdinalIgnoreCase) AndAlso Book.XL.Worksheets.Contains(value) Then
                     Throw New COMException("That name is already taken. Try a different one.", &H800A03EC)
                 End If
+                Dim old = XL.Name
                 XL.Name = value
+                ' Excel's names follow the sheet they refer to.
+                Dim reference As New Text.RegularExpressions.Regex("(^|,)('?)" & Text.RegularExpressions.Regex.Escape(old) & "\2!", Text.RegularExpressions.RegexOptions.IgnoreCase)
+                For Each named In Book.XL.NamedRanges.Concat(Book.XL.Worksheets.SelectMany(Function(s) s.NamedRanges))
+                    named.RefersTo = reference.Replace(named.RefersTo, "$1'" & value.Replace("'", "''") & "'!")
+                Next
             End Set
         End Property
 
@@ -356,12 +362,6 @@ Namespace Microsoft.Office.Interop.Excel
                 n += 1
             End While
             Dim copied = Book.Sheet(XL.CopyTo(Name & " (" & n & ")", If(After, Me).XL.Position + 1))
-            For Each named In XL.NamedRanges
-                Dim r = named.Ranges.First().RangeAddress
-                If Not copied.XL.NamedRanges.Contains(named.Name) Then
-                    copied.XL.NamedRanges.Add(named.Name, copied.XL.Range(r.FirstAddress.RowNumber, r.FirstAddress.ColumnNumber, r.LastAddress.RowNumber, r.LastAddress.ColumnNumber))
-                End If
-            Next
             copied.Activate()
         End Sub
     End Class
