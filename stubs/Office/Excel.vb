@@ -496,21 +496,28 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
+        ''' <summary>One cell's own style, or the style that a larger range sets on its cells.</summary>
+        Private ReadOnly Property Style As IXLStyle
+            Get
+                Return If(Row1 = Row2 AndAlso Col1 = Col2, Worksheet.XL.Cell(Row1, Col1).Style, XL.Style)
+            End Get
+        End Property
+
         Public ReadOnly Property Interior As Interior
             Get
-                Return New Interior(XL.Style)
+                Return New Interior(Style)
             End Get
         End Property
 
         Public ReadOnly Property Font As Font
             Get
-                Return New Font(XL.Style)
+                Return New Font(Style)
             End Get
         End Property
 
         Public ReadOnly Property Borders As Borders
             Get
-                Return New Borders(XL.Style)
+                Return New Borders(Style)
             End Get
         End Property
 
