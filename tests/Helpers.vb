@@ -107,7 +107,8 @@ Module Helpers
             Messages.Add(text.GetValue(form))
             Click(form, If(reply, "OK"))
         ElseIf TypeOf reply Is [Delegate] Then
-            CType(reply, [Delegate]).DynamicInvoke(form)
+            ' Posted, so that the forms it opens are answered by later ticks.
+            form.BeginInvoke(reply, form)
         Else
             Type(form, reply)
         End If
@@ -144,6 +145,6 @@ Module Helpers
             Application.DoEvents()
             Threading.Thread.Sleep(20)
         End While
-        Assert.True(done())
+        Assert.True(done(), "open: " & String.Join(", ", Application.OpenForms.Cast(Of Form)().Select(Function(f) f.Text)) & "; said: " & String.Join(" | ", Messages))
     End Sub
 End Module
