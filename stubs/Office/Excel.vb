@@ -149,11 +149,11 @@ Namespace Microsoft.Office.Interop.Excel
             Return book
         End Function
 
-        ''' <summary>A new workbook with one sheet, saved to Filename when it is closed.</summary>
-        Public Function Add(Optional Filename As String = Nothing) As Workbook
+        ''' <summary>A new workbook with one sheet.</summary>
+        Public Function Add() As Workbook
             Dim xl As New XLWorkbook()
             xl.Worksheets.Add("Sheet1")
-            Dim book As New Workbook(app, xl, If(Filename, "Book" & (List.Count + 1)))
+            Dim book As New Workbook(app, xl, "Book" & (List.Count + 1))
             List.Add(book)
             book.Activate()
             Return book
@@ -581,19 +581,13 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
 
         ''' <summary>A colour as VB's RGB() gives it, red in the low byte.</summary>
-        Public Property Color As Object
-            Get
-                Return ToRgb(style.Fill.BackgroundColor)
-            End Get
+        Public WriteOnly Property Color As Object
             Set(value As Object)
                 style.Fill.BackgroundColor = FromRgb(value)
             End Set
         End Property
 
-        Public Property ColorIndex As Object
-            Get
-                Return If(style.Fill.PatternType = XLFillPatternValues.None, XlColorIndex.xlColorIndexNone, XlColorIndex.xlColorIndexAutomatic)
-            End Get
+        Public WriteOnly Property ColorIndex As Object
             Set(value As Object)
                 If CInt(value) = XlColorIndex.xlColorIndexNone Then style.Fill.PatternType = XLFillPatternValues.None
             End Set
@@ -602,11 +596,6 @@ Namespace Microsoft.Office.Interop.Excel
         Friend Shared Function FromRgb(value As Object) As XLColor
             Dim c = CInt(value)
             Return XLColor.FromArgb(c And &HFF, (c >> 8) And &HFF, (c >> 16) And &HFF)
-        End Function
-
-        Friend Shared Function ToRgb(color As XLColor) As Object
-            If color.ColorType <> XLColorType.Color Then Return 16777215
-            Return CInt(color.Color.R) Or (CInt(color.Color.G) << 8) Or (CInt(color.Color.B) << 16)
         End Function
     End Class
 
@@ -617,10 +606,7 @@ Namespace Microsoft.Office.Interop.Excel
             Me.style = style
         End Sub
 
-        Public Property Color As Object
-            Get
-                Return Interior.ToRgb(style.Font.FontColor)
-            End Get
+        Public WriteOnly Property Color As Object
             Set(value As Object)
                 style.Font.FontColor = Interior.FromRgb(value)
             End Set
@@ -644,36 +630,29 @@ Namespace Microsoft.Office.Interop.Excel
             Me.style = style
         End Sub
 
-        Public Property LineStyle As Object
-            Get
-                Return If(style.Border.TopBorder = XLBorderStyleValues.None, -4142, XlLineStyle.xlContinuous)
-            End Get
+        Public WriteOnly Property LineStyle As Object
             Set(value As Object)
-                Dim line = If(CInt(value) = XlLineStyle.xlContinuous, XLBorderStyleValues.Thin, XLBorderStyleValues.None)
-                style.Border.OutsideBorder = line
-                style.Border.InsideBorder = line
+                Apply(If(CInt(value) = XlLineStyle.xlContinuous, XLBorderStyleValues.Thin, XLBorderStyleValues.None))
             End Set
         End Property
 
-        Public Property Weight As Object
-            Get
-                Return If(style.Border.TopBorder = XLBorderStyleValues.Thin, XlBorderWeight.xlThin, -4138)
-            End Get
+        Public WriteOnly Property Weight As Object
             Set(value As Object)
-                Dim line = If(CInt(value) = XlBorderWeight.xlThin, XLBorderStyleValues.Thin, XLBorderStyleValues.Medium)
-                style.Border.OutsideBorder = line
-                style.Border.InsideBorder = line
+                Apply(If(CInt(value) = XlBorderWeight.xlThin, XLBorderStyleValues.Thin, XLBorderStyleValues.Medium))
             End Set
         End Property
 
-        Public Property ColorIndex As Object
-            Get
-                Return XlColorIndex.xlColorIndexAutomatic
-            End Get
+        ''' <summary>Automatic: black.</summary>
+        Public WriteOnly Property ColorIndex As Object
             Set(value As Object)
                 style.Border.OutsideBorderColor = XLColor.Black
                 style.Border.InsideBorderColor = XLColor.Black
             End Set
         End Property
+
+        Private Sub Apply(line As XLBorderStyleValues)
+            style.Border.OutsideBorder = line
+            style.Border.InsideBorder = line
+        End Sub
     End Class
 End Namespace
