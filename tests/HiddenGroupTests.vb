@@ -50,15 +50,22 @@ Public Class HiddenGroupTests
 
     <Fact>
     Public Sub Copy_Output_Tabs_makes_one_numbered_Output_sheet_per_section()
-        Dim ribbon = Start(Sub(b) Biaxial(b, 1))
+        Dim ribbon = Start(Sub(b)
+                               Input(b, "INPUT_1", "BIAXIAL ANALYSIS", "SDPBi_End")
+                               b.AddWorksheet("Output_1")
+                           End Sub)
+        ' Neither sheet has its section names: the job offers to define them, and asks how many.
+        Answer("Yes", "Yes", "3", "Yes")
         ' The job ends in Marshal.ReleaseComObject, which rejects the stand-in's objects under
         ' Mono; what it did before is checked.
         Assert.Throws(Of ArgumentException)(Sub() ribbon.Button5.PerformClick())
         Dim book = App.ActiveWorkbook
         Assert.Equal({"INPUT_1", "Output_1", "Output_2", "Output_3"}, book.Sheets.Cast(Of Microsoft.Office.Interop.Excel.Worksheet)().Select(Function(s) s.Name))
         Assert.Equal({1.0, 2.0, 3.0}, {1, 2, 3}.Select(Function(i) book.Sheets("Output_" & i).Range("SA_Section_No").Value))
-        Assert.Empty(Messages)
+        Assert.Equal(New Object() {"Section No", 1.0, "Max Sections", 3.0}, {"L4", "M4", "L5", "M5"}.Select(Function(a) book.Sheets("INPUT_1").Range(a).Value))
+        Assert.Equal("Named range 'SA_Section_No' does not exist in the Sheet 'Output_1'. Would you like to define?", Messages(2))
 
+        Messages.Clear()
         book.Sheets("Output_1").Activate()
         Answer("OK")
         Assert.Throws(Of ArgumentException)(Sub() ribbon.Button5.PerformClick())
@@ -77,6 +84,21 @@ Public Class HiddenGroupTests
         ribbon.Button3.PerformClick()
         Pump(Function() Analysed().Count = 3 AndAlso input.Range("SDPBi_End").Value = "No")
         Assert.Equal({"INPUT_1 Yes 1", "INPUT_2 Yes 2", "INPUT_3 Yes 3"}, Runs)
+    End Sub
+
+    <Fact>
+    Public Sub Launch_for_Multiple_Sections_needs_every_Output_sheet_first()
+        Dim ribbon = Start(Sub(b)
+                               Biaxial(b, 1)
+                               b.AddWorksheet("Output_3")
+                           End Sub)
+        Answer("OK")
+        ribbon.Button3.PerformClick()
+        Pump(Function() Messages.Count = 1)
+        Assert.StartsWith("For program to run this function, Kindly ensure output sheets", Messages(0))
+        Assert.Equal("INPUT_1", App.ActiveSheet.Name)
+        Assert.Equal("No", App.ActiveSheet.Range("SDPBi_End").Value)
+        Assert.Empty(Runs)
     End Sub
 
     <Fact>

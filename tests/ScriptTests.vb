@@ -136,13 +136,15 @@ Public Class ScriptTests
     End Sub
 
     <Fact>
-    Public Sub Unknown_commands_and_missing_sheets_are_marked_ERROR()
+    Public Sub Commands_that_cannot_run_are_marked_ERROR_and_No_stops_the_script()
         Start(AddressOf Data)
-        Answer("Yes", "No")
-        Dim progress = Run(New List(Of String) From {"START", "FOO > Data", "INPUT_VALUE > Nope > A1 > 1", "END"})
-        Assert.Equal(New Object() {"SUCCESS", "ERROR", "ERROR", Nothing}, Column("Script", 2, 4))
-        Assert.StartsWith("Unknown command: 'FOO'.", Messages(0))
-        Assert.StartsWith("Worksheet 'Nope' not found.", Messages(1))
+        Answer("Yes", "Yes", "Yes", "No")
+        Dim progress = Run(New List(Of String) From {"START", "FOO > Data", "COPY_TAB > Data > INPUT_A", "GOAL_SEEK > Data > C1 > abc > Data > A1",
+                                                     "CLOSE_FILE", "INPUT_VALUE > Nope > A1 > 1", "END"})
+        Assert.Equal(New Object() {"SUCCESS", "ERROR", "ERROR", "ERROR", "ERROR", "ERROR", Nothing}, Column("Script", 2, 7))
+        Assert.Equal({"Unknown command: 'FOO'.", "Cannot execute Command 'COPY_TAB > Data > INPUT_A'", "Invalid Command: GOAL_SEEK > Data > C1 > abc > Data > A1'.", "Worksheet 'Nope' not found."},
+                     Messages.Select(Function(m) m.Split(CChar(vbCr))(0).Replace(" Kindly check!", "")))
+        Assert.Equal(3, App.ActiveWorkbook.Sheets.Count)
         Assert.Equal("Progress : Script execution interrupted!!", progress.lblprogress.Text)
     End Sub
 End Class
