@@ -2,6 +2,7 @@
 ' add-in in an AppDomain of its own with zenbeBex.dll.config as its configuration, as VSTO does,
 ' opens the workbook named on its command line in the Excel stand-in, creates and starts
 ' ThisAddIn, and shows the ribbon's visible buttons, a sheet picker and the active sheet's cells.
+Imports System.Configuration
 Imports System.Windows.Forms
 Imports Microsoft.Office.Tools.Ribbon
 Imports Excel = Microsoft.Office.Interop.Excel
@@ -21,6 +22,12 @@ Module Program
         Dim file = CStr(AppDomain.CurrentDomain.GetData("workbook"))
         Dim app As New Excel.Application()
         If file Is Nothing Then app.Workbooks.Add() Else app.Workbooks.Open(file)
+        ' Mono's settings provider reads only the entry assembly's configuration, and the add-in's
+        ' domain has no entry assembly: hand the add-in the settings of zenbeBex.dll.config.
+        Dim settings = CType(GetType(zenbeBex.ThisAddIn).Assembly.GetType("zenbeBex.My.MySettings").GetProperty("Default").GetValue(Nothing), ApplicationSettingsBase)
+        For Each setting As SettingElement In CType(ConfigurationManager.GetSection("applicationSettings/zenbeBex.My.MySettings"), ClientSettingsSection).Settings
+            settings(setting.Name) = System.ComponentModel.TypeDescriptor.GetConverter(settings.Properties(setting.Name).PropertyType).ConvertFromInvariantString(setting.Value.ValueXml.InnerText)
+        Next
         Dim addin As New zenbeBex.ThisAddIn(New Microsoft.Office.Tools.Excel.ApplicationFactory(), app)
         addin.OnStartup()
         Application.EnableVisualStyles()
