@@ -28,6 +28,7 @@ Module Helpers
         Messages.Clear()
         replies.Clear()
         Runs.Clear()
+        IO.File.Delete(StartedLog)
         Setting("STRUCT_Assist_Path", StandIn("STRUCT Assist"))
         Return New zenbeBex.zalmeRo()
     End Function

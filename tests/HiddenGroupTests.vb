@@ -104,9 +104,8 @@ Public Class HiddenGroupTests
     <Fact>
     Public Sub Launch_for_Particular_Section_names_the_sheet_by_its_section()
         Dim ribbon = Start(Sub(b) Biaxial(b, 2))
-        Dim before = Started().Length
         ribbon.Button4.PerformClick()
         Assert.Equal("INPUT_2", App.ActiveSheet.Name)
-        Pump(Function() Started().Length > before)
+        Pump(Function() Started().Contains("STRUCT Assist started"))
     End Sub
 End Class
