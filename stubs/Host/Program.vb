@@ -53,7 +53,14 @@ Class HostWindow
             Dim buttons As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .AutoSize = True}
             For Each item In group.Items.OfType(Of RibbonButton)().Where(Function(b) b.Visible)
                 Dim button As New Button With {.Text = item.Label, .AutoSize = True}
-                AddHandler button.Click, Sub() item.PerformClick()
+                ' Office drops what a ribbon handler throws, as here the ArgumentException that
+                ' Marshal.ReleaseComObject raises under Mono for the stand-in's objects.
+                AddHandler button.Click, Sub()
+                                             Try
+                                                 item.PerformClick()
+                                             Catch ex As Exception
+                                             End Try
+                                         End Sub
                 buttons.Controls.Add(button)
             Next
             box.Controls.Add(buttons)
