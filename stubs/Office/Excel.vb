@@ -193,7 +193,7 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public ReadOnly Property ActiveSheet As Object
             Get
-                If active Is Nothing OrElse Not wrappers.ContainsKey(active.XL) Then active = Sheets(1)
+                If active Is Nothing Then active = Sheets(1)
                 Return active
             End Get
         End Property
@@ -327,17 +327,16 @@ Namespace Microsoft.Office.Interop.Excel
 
         Private Function Resolve(address As String) As Range
             Dim named As IXLNamedRange = Nothing
+            Dim target As IXLRange
             If XL.NamedRanges.TryGetValue(address, named) OrElse Book.XL.NamedRanges.TryGetValue(address, named) Then
-                Dim target = named.Ranges.First()
-                Dim r = target.RangeAddress
-                Return New Range(Book.Sheet(target.Worksheet), r.FirstAddress.RowNumber, r.FirstAddress.ColumnNumber, r.LastAddress.RowNumber, r.LastAddress.ColumnNumber)
+                target = named.Ranges.First()
+            ElseIf XLHelper.IsValidRangeAddress(address.Replace("$", "")) Then
+                target = XL.Range(address.Replace("$", ""))
+            Else
+                Throw New COMException("Exception from HRESULT: 0x800A03EC", &H800A03EC)
             End If
-            address = address.Replace("$", "")
-            If XLHelper.IsValidRangeAddress(address) Then
-                Dim r = XL.Range(address).RangeAddress
-                Return New Range(Me, r.FirstAddress.RowNumber, r.FirstAddress.ColumnNumber, r.LastAddress.RowNumber, r.LastAddress.ColumnNumber)
-            End If
-            Throw New COMException("Exception from HRESULT: 0x800A03EC", &H800A03EC)
+            Dim r = target.RangeAddress
+            Return New Range(Book.Sheet(target.Worksheet), r.FirstAddress.RowNumber, r.FirstAddress.ColumnNumber, r.LastAddress.RowNumber, r.LastAddress.ColumnNumber)
         End Function
 
         Public Property Visible As XlSheetVisibility
