@@ -56,19 +56,18 @@ Public Class HiddenGroupTests
                            End Sub)
         ' Neither sheet has its section names: the job offers to define them, and asks how many.
         Answer("Yes", "Yes", "3", "Yes")
-        ' The job ends in Marshal.ReleaseComObject, which rejects the stand-in's objects under
-        ' Mono; what it did before is checked.
-        Assert.Throws(Of ArgumentException)(Sub() ribbon.Button5.PerformClick())
+        ribbon.Button5.PerformClick()
         Dim book = App.ActiveWorkbook
         Assert.Equal({"INPUT_1", "Output_1", "Output_2", "Output_3"}, book.Sheets.Cast(Of Microsoft.Office.Interop.Excel.Worksheet)().Select(Function(s) s.Name))
         Assert.Equal({1.0, 2.0, 3.0}, {1, 2, 3}.Select(Function(i) book.Sheets("Output_" & i).Range("SA_Section_No").Value))
         Assert.Equal(New Object() {"Section No", 1.0, "Max Sections", 3.0}, {"L4", "M4", "L5", "M5"}.Select(Function(a) book.Sheets("INPUT_1").Range(a).Value))
         Assert.Equal("Named range 'SA_Section_No' does not exist in the Sheet 'Output_1'. Would you like to define?", Messages(2))
+        Assert.Equal("Succesfully copied multiple Output Sheets.", Messages.Last())
 
         Messages.Clear()
         book.Sheets("Output_1").Activate()
         Answer("OK")
-        Assert.Throws(Of ArgumentException)(Sub() ribbon.Button5.PerformClick())
+        ribbon.Button5.PerformClick()
         Assert.StartsWith("This function is not allowed for this Tab.", Messages.Single())
         Assert.Equal(4, book.Sheets.Count)
     End Sub

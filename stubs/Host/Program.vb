@@ -53,8 +53,7 @@ Class HostWindow
             Dim buttons As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .AutoSize = True}
             For Each item In group.Items.OfType(Of RibbonButton)().Where(Function(b) b.Visible)
                 Dim button As New Button With {.Text = item.Label, .AutoSize = True}
-                ' Office drops what a ribbon handler throws, as here the ArgumentException that
-                ' Marshal.ReleaseComObject raises under Mono for the stand-in's objects.
+                ' Office drops what a ribbon handler throws.
                 AddHandler button.Click, Sub()
                                              Try
                                                  item.PerformClick()
