@@ -76,13 +76,15 @@ Public Class HiddenGroupTests
     Public Sub Launch_for_Multiple_Sections_runs_each_section_in_turn()
         Dim ribbon = Start(Sub(b)
                                Biaxial(b, 1)
-                               b.AddWorksheet("Output_2")
+                               b.AddWorksheet("Output_2").Cell("B1").FormulaA1 = "INPUT_1!M4*2"
                                b.AddWorksheet("Output_3")
                            End Sub)
         Dim input = App.ActiveWorkbook.Sheets("INPUT_1")
         ribbon.Button3.PerformClick()
         Pump(Function() Analysed().Count = 3 AndAlso input.Range("SDPBi_End").Value = "No")
         Assert.Equal({"INPUT_1 Yes 1", "INPUT_2 Yes 2", "INPUT_3 Yes 3"}, Runs)
+        ' Formulas follow the renamed INPUT sheet.
+        Assert.Equal(6.0, App.ActiveWorkbook.Sheets("Output_2").Range("B1").Value)
     End Sub
 
     <Fact>

@@ -291,10 +291,14 @@ Namespace Microsoft.Office.Interop.Excel
                 End If
                 Dim old = XL.Name
                 XL.Name = value
-                ' Excel's names follow the sheet they refer to.
-                Dim reference As New Text.RegularExpressions.Regex("(^|,)('?)" & Text.RegularExpressions.Regex.Escape(old) & "\2!", Text.RegularExpressions.RegexOptions.IgnoreCase)
+                ' Excel's names and formulas follow the sheet they refer to.
+                Dim reference As New Text.RegularExpressions.Regex("(?<![\w.])('?)" & Text.RegularExpressions.Regex.Escape(old) & "\1!", Text.RegularExpressions.RegexOptions.IgnoreCase)
+                Dim renamed = "'" & value.Replace("'", "''") & "'!"
                 For Each named In Book.XL.NamedRanges.Concat(Book.XL.Worksheets.SelectMany(Function(s) s.NamedRanges))
-                    named.RefersTo = reference.Replace(named.RefersTo, "$1'" & value.Replace("'", "''") & "'!")
+                    named.RefersTo = reference.Replace(named.RefersTo, renamed)
+                Next
+                For Each cell In Book.XL.Worksheets.SelectMany(Function(s) s.CellsUsed(Function(c) c.HasFormula))
+                    cell.FormulaA1 = reference.Replace(cell.FormulaA1, renamed)
                 Next
             End Set
         End Property
