@@ -293,7 +293,8 @@ Public Class FrmProgress
             End If
             Dim TargetRange As Range = sh1XL(cellrange_targetcell)
             Dim VariableRange As Range = sh2XL(cellrange_variablecell)
-            TargetRange.GoalSeek(Goal:=targetvalue, ChangingCell:=VariableRange)
+            ' GoalSeek returns False when it cannot reach the target value.
+            If TargetRange.GoalSeek(Goal:=targetvalue, ChangingCell:=VariableRange) = False Then Return False
             Return True
         Catch ex As Exception
             Error_in_line_Msgbox(currentLine, ex)
@@ -402,9 +403,10 @@ Public Class FrmProgress
                 If Me.stop_launch = True Then
                     Exit For
                 End If
-                ' Exit Try still runs Finally and then moves to the next line. A "BLANK" line
-                ' neither advances the counter nor gets a status.
-                If currentLine.ToUpper = "BLANK".ToUpper Then
+                ' Exit Try still runs Finally and then moves to the next line. A "BLANK" or
+                ' whitespace-only line, which Scriptline_count leaves out, neither advances the
+                ' counter nor gets a status.
+                If String.IsNullOrWhiteSpace(currentLine) OrElse currentLine.ToUpper = "BLANK".ToUpper Then
                     Exit Try
                 End If
                 UpdateProgress_start(Me.script_count, currentLine)
@@ -506,16 +508,15 @@ Public Class FrmProgress
                     'CLOSE FILE
                     Case "CLOSE_FILE"
                         ' Closing saves the workbook's changes. The main workbook is never closed
-                        ' here, and trying to close it is marked ERROR.
-                        Await Task.Run(Sub()
-                                           If (WBK IsNot Nothing) AndAlso (WBK IsNot mainWBK) Then
-                                               WBK.Close(SaveChanges:=True)
-                                               WBK = mainWBK
-                                               Me.Success_or_error(True, Me.current_execution_row)
-                                           Else
-                                               Me.Success_or_error(False, Me.current_execution_row)
-                                           End If
-                                       End Sub)
+                        ' here, and trying to close it is marked ERROR. Like every command, it runs on
+                        ' this thread, because Excel's object model is single-threaded.
+                        If (WBK IsNot Nothing) AndAlso (WBK IsNot mainWBK) Then
+                            WBK.Close(SaveChanges:=True)
+                            WBK = mainWBK
+                            Me.Success_or_error(True, Me.current_execution_row)
+                        Else
+                            Me.Success_or_error(False, Me.current_execution_row)
+                        End If
                     Case "BLANK"
                         Await Task.Delay(200)
                     Case "END"

@@ -35,7 +35,15 @@ Public Class Program_Controls
     Public Shared Sub Check_for_Version_Online(auto_check As Boolean)
         Dim local_program_name = Program_name
         Dim local_version = My.Application.Info.Version
-        Dim apps As List(Of AppDefinition) = Load_JSON_from_Net()
+        Dim apps As List(Of AppDefinition)
+        Try
+            apps = Load_JSON_from_Net()
+        Catch ex As Exception
+            ' A feed that can't be read ends the check: silently when automatic, with its error
+            ' when asked for.
+            If auto_check = False Then MsgBox("Error Occurred : " & ex.Message, MsgBoxStyle.Critical, local_program_name)
+            Exit Sub
+        End Try
         For Each Program In apps
             ' Option Compare Text makes this name match case-insensitive.
             If Program.Name = local_program_name Then
@@ -54,9 +62,13 @@ Public Class Program_Controls
                             si.FileName = zalmeRo_Application_Manager
                             si.WindowStyle = ProcessWindowStyle.Normal
                             ' With UseShellExecute, "runas" asks for elevation through UAC, and
-                            ' declining the prompt raises a Win32Exception.
+                            ' declining the prompt raises a Win32Exception, as a missing manager does.
                             si.Verb = "runas"
-                            Process.Start(si)
+                            Try
+                                Process.Start(si)
+                            Catch ex As System.ComponentModel.Win32Exception
+                                MsgBox("Error Occurred : " & ex.Message, MsgBoxStyle.Critical, local_program_name)
+                            End Try
                         End If
                     Else
                         ' Automatic checks stay silent when up to date; this method saves the
@@ -79,7 +91,7 @@ Public Class Program_Controls
 
         Using httpClient As New HttpClient()
             ' Blocks the calling thread until the feed downloads; network or HTTP errors surface
-            ' as exceptions.
+            ' as exceptions, which Check_for_Version_Online catches.
             Dim jsonText As String = httpClient.GetStringAsync(AppsJsonUrl).GetAwaiter().GetResult()
             Dim apps = JsonConvert.DeserializeObject(Of List(Of AppDefinition))(jsonText)
             ' A literal JSON null yields Nothing; the empty list then matches no entry.

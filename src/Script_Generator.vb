@@ -10,7 +10,7 @@ Public Class Script_Generator
     Private script_count As Integer
     ''' <summary>
     ''' Workbook where cells are picked. It is main_Workbook unless OPEN_FILE has opened one
-    ''' external file; CLOSE_FILE and a deletion set it back.
+    ''' external file; CLOSE_FILE and deleting the OPEN_FILE line set it back.
     ''' </summary>
     Private Command_workbook As Excel.Workbook
     ''' <summary>
@@ -135,13 +135,13 @@ Public Class Script_Generator
     End Sub
 
     ''' <summary>
-    ''' Fills the combo box with sheet names from Command_workbook. Any command other than
-    ''' LAUNCH_STRUCTAssist lists every sheet.
+    ''' Fills the combo box with sheet names from Command_workbook, or from main_Workbook for the
+    ''' scripting sheets. Any command other than LAUNCH_STRUCTAssist lists every sheet.
     ''' </summary>
     Private Sub LoadOpenWorkbookSheetsToComboBox(selectedCommand As String, combobox As ComboBox)
         ' Clear existing items from the combo boxes
-        ' Get the active workbook
-        Dim activeWorkbook = Command_workbook
+        ' Get the workbook to list
+        Dim activeWorkbook = If(combobox Is cmbScriptingSheet, main_Workbook, Command_workbook)
         combobox.Items.Clear()
         If selectedCommand = "LAUNCH_STRUCTAssist" Then
             ' Loop through the worksheets and load only those starting with the input prefix
@@ -405,6 +405,8 @@ Public Class Script_Generator
             txbCommandPreview.Lines = lines.Take(lines.Length - 1).ToArray
             ' Once only START remains, the count is 1 and the button hides.
             script_count -= 1
+            ' Deleting the OPEN_FILE line sends range picking back to the main workbook.
+            If last_line.StartsWith("OPEN_FILE") Then Command_workbook = main_Workbook
         Else
             MsgBox("No command to delete.", MsgBoxStyle.Information, My.Settings.App_Name)
         End If
@@ -413,8 +415,6 @@ Public Class Script_Generator
         Else
             btnDeletePreviousCommand.Visible = False
         End If
-        ' Any deletion sends range picking back to the main workbook, whatever line was removed.
-        Command_workbook = main_Workbook
     End Sub
 
     Private Sub BtnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
@@ -442,6 +442,8 @@ Public Class Script_Generator
         ' START plus END gives 2 lines, so at least one real command is required.
         If lines.Count <= 2 Then
             MsgBox("Oops! Something went wrong while generating the script. Please double-check and give it another try.", MsgBoxStyle.Critical, My.Settings.App_Name)
+            ' The END appended above is taken back, so commands added later come before END.
+            BtnDeletePreviousCommand_Click(btnDeletePreviousCommand, EventArgs.Empty)
             Exit Sub
         End If
         Dim row As Integer = 1
@@ -485,7 +487,8 @@ Public Class Script_Generator
 
     Private Sub BtnAddNewSheet_Click(sender As Object, e As EventArgs) Handles BtnAddNewSheet.Click
         Dim app As Excel.Application = Globals.ThisAddIn.Application
-        Dim workbook As Excel.Workbook = app.ActiveWorkbook
+        ' The script's workbook, even while a file that OPEN_FILE opened is active.
+        Dim workbook As Excel.Workbook = main_Workbook
         ' Without Type the InputBox returns False on Cancel. Stored in a String it becomes
         ' "False", hence the "FALSE" text check.
         Dim newSheetName As String = app.InputBox("Enter the name of the new Scripting sheet:", My.Settings.App_Name, My.Settings.Struct_Assist_Mult_Tab_name)
@@ -519,7 +522,7 @@ Public Class Script_Generator
 
     Private Sub CmbScriptingSheet_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbScriptingSheet.SelectedIndexChanged
         Dim app As Excel.Application = Globals.ThisAddIn.Application
-        Dim activeWorkbook As Excel.Workbook = app.ActiveWorkbook
+        Dim activeWorkbook As Excel.Workbook = main_Workbook
 
         Dim activesheet As Excel.Worksheet = Nothing
         Try

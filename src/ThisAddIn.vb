@@ -28,11 +28,7 @@ Public Class ThisAddIn
     End Sub
 
     Private Sub ThisAddIn_Startup() Handles Me.Startup
-        ' An update feed that can't be reached must not keep the add-in from starting.
-        Try
-            Program_Controls.update_Program_occasionally()
-        Catch ex As Exception
-        End Try
+        Program_Controls.update_Program_occasionally()
     End Sub
 
     Public Shared Function Check_for_sheet(app As Excel.Application, sheet_name As String) As Boolean

@@ -521,8 +521,12 @@ Public Class zalmeRo
 
         If abort_setting = False Then
             ' A fractional cell value is rounded into the Integer. A value of 0 or less aborts
-            ' with a message.
-            no_of_sheets = ws.Range(custom_name_Max_Sections).Value
+            ' with a message, and so does text or a number too large for an Integer.
+            Try
+                no_of_sheets = ws.Range(custom_name_Max_Sections).Value
+            Catch ex As Exception
+                no_of_sheets = 0
+            End Try
             If no_of_sheets <= 0 Then
                 MsgBox("Please provide the number of max sections in the Named Range 'SA_Max_Sections'", MsgBoxStyle.Critical, My.Settings.App_Name)
                 abort_setting = True
@@ -837,7 +841,14 @@ Public Class zalmeRo
 
         ' Check for the existence of 'SA_Section_No' and 'SA_Max_Sections'
         If NamedRangeExistsInSheet(ws, custom_name_Section_No) = True And NamedRangeExistsInSheet(ws, custom_name_Max_Sections) = True Then
-            max_Section_Sheets = ws.Range(custom_name_Max_Sections).Value
+            Try
+                max_Section_Sheets = ws.Range(custom_name_Max_Sections).Value
+            Catch ex As Exception
+                ' Text or a number too large for an Integer.
+                MsgBox("Please provide the number of max sections in the Named Range 'SA_Max_Sections'", MsgBoxStyle.Critical, My.Settings.App_Name)
+                abort_setting = True
+                Exit Sub
+            End Try
 
             Dim command As String = ws.Range(analysis_status_for_all_sheets).Value
 
@@ -864,7 +875,8 @@ Public Class zalmeRo
 
                 current_sheet_name = "INPUT_" & i
                 ' The sheet name follows the section number, e.g. "INPUT_1", "INPUT_2" and so on.
-                wb.ActiveSheet.Name = current_sheet_name
+                ' ws, not the active sheet, which the user may have changed during the wait.
+                ws.Name = current_sheet_name
                 ws.Range("STATUS").Value = "ANALYSING"
 
                 ThisAddIn.Launch_StructAssist()

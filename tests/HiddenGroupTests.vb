@@ -70,6 +70,15 @@ Public Class HiddenGroupTests
         ribbon.Button5.PerformClick()
         Assert.StartsWith("This function is not allowed for this Tab.", Messages.Single())
         Assert.Equal(4, book.Sheets.Count)
+
+        ' A max-sections cell that holds no number is refused, and Excel calculates again.
+        Messages.Clear()
+        book.Sheets("INPUT_1").Range("M5").Value = "three"
+        book.Sheets("INPUT_1").Activate()
+        Answer("OK", "OK")
+        ribbon.Button5.PerformClick()
+        Assert.StartsWith("Please provide the number of max sections", Messages(0))
+        Assert.Equal(Microsoft.Office.Interop.Excel.XlCalculation.xlCalculationAutomatic, App.Calculation)
     End Sub
 
     <Fact>
@@ -81,7 +90,11 @@ Public Class HiddenGroupTests
                            End Sub)
         Dim input = App.ActiveWorkbook.Sheets("INPUT_1")
         ribbon.Button3.PerformClick()
-        Pump(Function() Analysed().Count = 3 AndAlso input.Range("SDPBi_End").Value = "No")
+        ' The user looks at Output_3 while each section runs; the INPUT sheet is still the one renamed.
+        Pump(Function()
+                 App.ActiveWorkbook.Sheets("Output_3").Activate()
+                 Return Analysed().Count = 3 AndAlso input.Range("SDPBi_End").Value = "No"
+             End Function)
         Assert.Equal({"INPUT_1 Yes 1", "INPUT_2 Yes 2", "INPUT_3 Yes 3"}, Runs)
         ' Formulas follow the renamed INPUT sheet.
         Assert.Equal(6.0, App.ActiveWorkbook.Sheets("Output_2").Range("B1").Value)
@@ -100,6 +113,13 @@ Public Class HiddenGroupTests
         Assert.Equal("INPUT_1", App.ActiveSheet.Name)
         Assert.Equal("No", App.ActiveSheet.Range("SDPBi_End").Value)
         Assert.Empty(Runs)
+
+        Messages.Clear()
+        App.ActiveSheet.Range("M5").Value = "three"
+        Answer("OK")
+        ribbon.Button3.PerformClick()
+        Pump(Function() Messages.Count = 1)
+        Assert.StartsWith("Please provide the number of max sections", Messages(0))
     End Sub
 
     <Fact>

@@ -50,6 +50,7 @@ Public Class ScriptTests
         Start(AddressOf Data)
         Dim path = External()
         Answer(Sub(f As zenbeBex.Script_Generator)
+                   f.btnOK.PerformClick()
                    f.cmbSelectedCommand.SelectedItem = "LAUNCH_STRUCTAssist"
                    f.WorksheetComboBox.SelectedItem = "INPUT_A"
                    f.cmbSelectedCommand.SelectedItem = "COPY_TAB"
@@ -59,37 +60,41 @@ Public Class ScriptTests
                    Next
                    f.btnDeletePreviousCommand.PerformClick()
                    f.btnOK.PerformClick()
-               End Sub, "Data2", "Data!B2", "42", "Data!A1:B2", "Data!D1", "Data!C1", "10", "Data!A1", path)
+               End Sub, "OK", "Data2", "Data!B2", "42", "Data!A1:B2", "Data!D1", "Data!C1", "10", "Data!A1", path)
         Using generator As New zenbeBex.Script_Generator()
             generator.ShowDialog()
         End Using
         Assert.Equal(New Object() {"START", "LAUNCH_STRUCTAssist > Yes > INPUT_A", "COPY_TAB > Data > Data2", "INPUT_VALUE > Data > B2 > 42",
                      "COPY_PASTE > Data > A1:B2 > Data > D1", "GOAL_SEEK > Data > C1 > 10 > Data > A1", "OPEN_FILE > " & path, "END", Nothing}, Column("Script", 1, 9))
         Assert.Equal(1, App.Workbooks.Count)
-        Assert.Empty(Messages)
+        Assert.Equal({"Oops!"}, Messages.Select(Function(m) m.Split(" "c)(0)))
     End Sub
 
     <Fact>
     Public Sub Script_Generator_loads_a_sheets_script_and_starts_a_new_sheet_at_START()
+        Dim path = External()
         Start(Sub(b)
                   Data(b)
                   b.Worksheet("Script").Cell("A1").Value = "START"
                   b.Worksheet("Script").Cell("A2").Value = "INPUT_VALUE > Data > B2 > 1"
                   b.Worksheet("Script").Cell("A3").Value = "END"
               End Sub)
+        Dim book = App.ActiveWorkbook
         Dim preview As String() = Nothing
         Answer(Sub(f As zenbeBex.Script_Generator)
                    preview = f.txbCommandPreview.Lines
+                   f.cmbSelectedCommand.SelectedItem = "OPEN_FILE"
                    f.BtnAddNewSheet.PerformClick()
                    preview = preview.Concat(f.txbCommandPreview.Lines).ToArray()
                    f.BtnAddNewSheet.PerformClick()
                    f.btnCancel.PerformClick()
-               End Sub, "Script 2", "Script")
+               End Sub, path, "Script 2", "Script")
         Using generator As New zenbeBex.Script_Generator()
             generator.ShowDialog()
         End Using
         Assert.Equal({"START", "INPUT_VALUE > Data > B2 > 1", "START"}, preview)
-        Assert.Equal("Script 2", App.ActiveWorkbook.Sheets(App.ActiveWorkbook.Sheets.Count).Name)
+        ' The new scripting sheet goes into the workbook of the script, not the file OPEN_FILE opened.
+        Assert.Equal("Script 2", book.Sheets(book.Sheets.Count).Name)
         Assert.Equal({"A sheet with this name already exists."}, Messages)
     End Sub
 
@@ -139,9 +144,10 @@ Public Class ScriptTests
     Public Sub Commands_that_cannot_run_are_marked_ERROR_and_No_stops_the_script()
         Start(AddressOf Data)
         Answer("Yes", "Yes", "Yes", "No")
-        Dim progress = Run(New List(Of String) From {"START", "FOO > Data", "COPY_TAB > Data > INPUT_A", "GOAL_SEEK > Data > C1 > abc > Data > A1",
-                                                     "CLOSE_FILE", "INPUT_VALUE > Nope > A1 > 1", "END"})
-        Assert.Equal(New Object() {"SUCCESS", "ERROR", "ERROR", "ERROR", "ERROR", "ERROR", Nothing}, Column("Script", 2, 7))
+        ' A whitespace line is passed over like BLANK; B2 does not feed C1, so that goal seek fails.
+        Dim progress = Run(New List(Of String) From {"START", " ", "FOO > Data", "COPY_TAB > Data > INPUT_A", "GOAL_SEEK > Data > C1 > abc > Data > A1",
+                                                     "GOAL_SEEK > Data > C1 > 20 > Data > B2", "CLOSE_FILE", "INPUT_VALUE > Nope > A1 > 1", "END"})
+        Assert.Equal(New Object() {"SUCCESS", Nothing, "ERROR", "ERROR", "ERROR", "ERROR", "ERROR", "ERROR", Nothing}, Column("Script", 2, 9))
         Assert.Equal({"Unknown command: 'FOO'.", "Cannot execute Command 'COPY_TAB > Data > INPUT_A'", "Invalid Command: GOAL_SEEK > Data > C1 > abc > Data > A1'.", "Worksheet 'Nope' not found."},
                      Messages.Select(Function(m) m.Split(CChar(vbCr))(0).Replace(" Kindly check!", "")))
         Assert.Equal(3, App.ActiveWorkbook.Sheets.Count)

@@ -42,6 +42,22 @@ Public Class UpdateTests
         End Using
         Assert.StartsWith("A New version 1.2.0 of STRUCT Assist Excel Addin is available.", Messages(0))
 
+        ' The Application Manager is missing, or the user declines to elevate it.
+        zenbeBex.Program_Controls.zalmeRo_Application_Manager = StandIn("none")
+        Messages.Clear()
+        Using Serve("1.2.0")
+            Answer("Yes", "OK", "OK")
+            ribbon.Button8.PerformClick()
+        End Using
+        zenbeBex.Program_Controls.zalmeRo_Application_Manager = StandIn("zalmeRo Application Manager")
+        Assert.StartsWith("Error Occurred : ", Messages(2))
+
+        ' The feed can't be reached.
+        Messages.Clear()
+        Answer("OK")
+        ribbon.Button8.PerformClick()
+        Assert.StartsWith("Error Occurred : ", Messages.Single())
+
         zenbeBex.My.MySettings.Default.Updatecheck = Nothing
         Messages.Clear()
         Using Serve("1.1.0")
