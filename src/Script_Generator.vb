@@ -521,7 +521,6 @@ Public Class Script_Generator
     End Sub
 
     Private Sub CmbScriptingSheet_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbScriptingSheet.SelectedIndexChanged
-        Dim app As Excel.Application = Globals.ThisAddIn.Application
         Dim activeWorkbook As Excel.Workbook = main_Workbook
 
         Dim activesheet As Excel.Worksheet = Nothing
