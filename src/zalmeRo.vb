@@ -76,18 +76,18 @@ Public Class zalmeRo
     Private Function LoadScriptFromExcel()
         scriptLines.Clear()
 
-        Dim newApp As Excel.Application = Globals.ThisAddIn.Application
-        Dim newWB As Excel.Workbook = newApp.ActiveWorkbook
-        Dim activesheet As String = newApp.ActiveSheet.name
+        Dim app As Excel.Application = Globals.ThisAddIn.Application
+        Dim wb As Excel.Workbook = app.ActiveWorkbook
+        Dim activesheet_name As String = app.ActiveSheet.name
 
         Try
-            Dim newsheet As Excel.Worksheet = newWB.Sheets(activesheet)
+            Dim sheet As Excel.Worksheet = wb.Sheets(activesheet_name)
             Dim i As Integer = 1
             Dim blankCount As Integer = 0
             Dim endFound As Boolean = False
 
             ' Ensure the first command is START
-            Dim startValue As Object = newsheet.Cells(i, 1).Value
+            Dim startValue As Object = sheet.Cells(i, 1).Value
             ' The check ignores case. Row 1 is read again in the loop and added to scriptLines as
             ' the START entry.
             If startValue Is Nothing OrElse startValue.ToString().Trim().ToUpper() <> "START" Then
@@ -99,14 +99,14 @@ Public Class zalmeRo
             Do While blankCount < 100
                 ' Column B of every visited row loses its fill, font colour, bold and contents
                 ' before column A is read.
-                Dim cmd As Excel.Range = newsheet.Cells(i, 2)
+                Dim cmd As Excel.Range = sheet.Cells(i, 2)
 
                 cmd.Interior.ColorIndex = Excel.XlColorIndex.xlColorIndexNone
                 cmd.Font.Color = RGB(0, 0, 0)
                 cmd.Font.Bold = False
                 cmd.ClearContents()
 
-                Dim cellValue As Object = newsheet.Cells(i, 1).Value
+                Dim cellValue As Object = sheet.Cells(i, 1).Value
 
                 If cellValue Is Nothing OrElse String.IsNullOrWhiteSpace(cellValue.ToString()) Then
                     blankCount += 1
@@ -114,9 +114,9 @@ Public Class zalmeRo
                 Else
                     Dim commandText As String = cellValue.ToString().Trim()
 
-                    If commandText.ToUpper = "START".ToUpper Then
+                    If commandText.ToUpper = "START" Then
                         scriptLines.Add(commandText)
-                    ElseIf commandText.ToUpper = "END".ToUpper Then
+                    ElseIf commandText.ToUpper = "END" Then
                         scriptLines.Add(commandText)
                         endFound = True
                         Exit Do
@@ -133,7 +133,7 @@ Public Class zalmeRo
 
             ' Clears the whole of column B once more after the read, including rows the loop never
             ' reached.
-            newsheet.Columns("B").ClearContents
+            sheet.Columns("B").ClearContents
 
             ' Handle missing END cmd or exceeded blank rows
             If Not endFound AndAlso blankCount >= 100 Then
@@ -191,15 +191,15 @@ Public Class zalmeRo
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As RibbonControlEventArgs) Handles Button2.Click
-        Dim newApp As Excel.Application = Globals.ThisAddIn.Application
+        Dim app As Excel.Application = Globals.ThisAddIn.Application
         Dim active_launch_sheet As String = My.Settings.Struct_Assist_Mult_Tab_name
 
         ' An existing launch sheet is run straight away. Otherwise the sheet is only created and
         ' filled, so the user can review the order first.
-        If ThisAddIn.Check_for_sheet(newApp, active_launch_sheet) Then
-            ExecuteLaunchSequence(newApp)
+        If ThisAddIn.Check_for_sheet(app, active_launch_sheet) Then
+            ExecuteLaunchSequence(app)
         Else
-            CreateLaunchSequenceSheet(newApp)
+            CreateLaunchSequenceSheet(app)
         End If
     End Sub
 
@@ -462,13 +462,9 @@ Public Class zalmeRo
         Dim wb As Excel.Workbook = Nothing
         Dim ws As Excel.Worksheet = Nothing
         Dim no_of_sheets As Integer
-        Dim sourceSheetName As String
         Dim sheetName As String
         Dim copies_done As Boolean
-        Dim msg As String
         Dim i As Integer
-        Dim old_ws As Excel.Worksheet
-        Dim sr As Excel._Worksheet
 
         Dim no_of_copies_needed As Boolean
 
@@ -485,7 +481,7 @@ Public Class zalmeRo
         End If
 
         ' From here on, every return path switches calculation back to automatic and screen
-        ' updating back on. The earlier return at 414 comes before either is changed.
+        ' updating back on. The earlier return above comes before either is changed.
         app.ScreenUpdating = False
         app.Calculation = Excel.XlCalculation.xlCalculationManual
 
@@ -613,49 +609,48 @@ Public Class zalmeRo
     End Sub
 
     Private Sub Button4_Click(sender As Object, e As RibbonControlEventArgs) Handles Button4.Click
-        Dim None_app As Excel.Application = Nothing
-        Dim None_wb As Excel.Workbook = Nothing
-        Dim None_ws As Excel.Worksheet = Nothing
-        Dim custom_name_sec_no As String
+        Dim app As Excel.Application = Nothing
+        Dim wb As Excel.Workbook = Nothing
+        Dim ws As Excel.Worksheet = Nothing
 
 
         abort_setting = False
-        None_app = Globals.ThisAddIn.Application
+        app = Globals.ThisAddIn.Application
 
-        If None_app.Workbooks.Count = 0 Then
+        If app.Workbooks.Count = 0 Then
             MsgBox("No active workbook found.", MsgBoxStyle.Critical, My.Settings.App_Name)
-            If None_ws IsNot Nothing Then Marshal.ReleaseComObject(None_ws)
-            If None_wb IsNot Nothing Then Marshal.ReleaseComObject(None_wb)
+            If ws IsNot Nothing Then Marshal.ReleaseComObject(ws)
+            If wb IsNot Nothing Then Marshal.ReleaseComObject(wb)
             Return
         End If
 
-        None_wb = None_app.ActiveWorkbook
-        None_ws = CType(None_wb.ActiveSheet, Excel.Worksheet)
+        wb = app.ActiveWorkbook
+        ws = CType(wb.ActiveSheet, Excel.Worksheet)
 
-        If Left(None_ws.Name, Len(My.Settings.INPUT_Prefix)) <> My.Settings.INPUT_Prefix Then
+        If Left(ws.Name, Len(My.Settings.INPUT_Prefix)) <> My.Settings.INPUT_Prefix Then
             MsgBox("This function is not allowed for this Tab. Kindly select an INPUT sheet with " & ControlChars.Quote & My.Settings.INPUT_Prefix & ControlChars.Quote & " as a prefix and then retry.", MsgBoxStyle.Critical, My.Settings.App_Name)
             abort_setting = True
-            If None_ws IsNot Nothing Then Marshal.ReleaseComObject(None_ws)
-            If None_wb IsNot Nothing Then Marshal.ReleaseComObject(None_wb)
-            None_app.Calculation = Excel.XlCalculation.xlCalculationAutomatic
-            None_app.ScreenUpdating = True
+            If ws IsNot Nothing Then Marshal.ReleaseComObject(ws)
+            If wb IsNot Nothing Then Marshal.ReleaseComObject(wb)
+            app.Calculation = Excel.XlCalculation.xlCalculationAutomatic
+            app.ScreenUpdating = True
             Return
         End If
 
-        If Check_for_biaxial_analysis_input(None_ws) = False Then
+        If Check_for_biaxial_analysis_input(ws) = False Then
             MsgBox("This function is allowed only for Input Tabs of 'BIAXIAL ANALYSIS'. Kindly Check.", MsgBoxStyle.Critical, My.Settings.App_Name)
             abort_setting = True
-            If None_ws IsNot Nothing Then Marshal.ReleaseComObject(None_ws)
-            If None_wb IsNot Nothing Then Marshal.ReleaseComObject(None_wb)
-            None_app.Calculation = Excel.XlCalculation.xlCalculationAutomatic
-            None_app.ScreenUpdating = True
+            If ws IsNot Nothing Then Marshal.ReleaseComObject(ws)
+            If wb IsNot Nothing Then Marshal.ReleaseComObject(wb)
+            app.Calculation = Excel.XlCalculation.xlCalculationAutomatic
+            app.ScreenUpdating = True
             Return
         End If
 
-        If NamedRangeExistsInSheet(None_ws, custom_name_Section_No) = True And NamedRangeExistsInSheet(None_ws, custom_name_Max_Sections) = True Then
+        If NamedRangeExistsInSheet(ws, custom_name_Section_No) = True And NamedRangeExistsInSheet(ws, custom_name_Max_Sections) = True Then
             ' The sheet name carries the current section number. For example, section 3 renames
             ' the active sheet to "INPUT_3" before launch.
-            None_wb.ActiveSheet.Name = "INPUT_" & None_ws.Range(custom_name_Section_No).Value
+            wb.ActiveSheet.Name = "INPUT_" & ws.Range(custom_name_Section_No).Value
             ThisAddIn.Launch_StructAssist()
         Else
             MsgBox("Named Ranges 'SA_Section_No' and/or 'SA_Max_Sections' are not defined in the Sheet. Kindly use the 'Copy Output Tabs' button first.", MsgBoxStyle.Critical, My.Settings.App_Name)
@@ -867,8 +862,6 @@ Public Class zalmeRo
             ' SDPBi_End is forced to "Yes" for the whole run, and the saved value is written back
             ' after the last section.
             ws.Range(analysis_status_for_all_sheets).Value = "Yes"
-
-            Dim FirstSDPGraphCheckDone As Boolean
 
             For i = 1 To max_Section_Sheets
                 ws.Range(custom_name_Section_No).Value = i

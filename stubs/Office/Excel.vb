@@ -265,11 +265,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
     End Class
 
-    Public Interface _Worksheet
-    End Interface
-
     Public Class Worksheet
-        Implements _Worksheet
         Friend ReadOnly Book As Workbook
         Public ReadOnly Property XL As IXLWorksheet
         Public ReadOnly Property Names As Names
