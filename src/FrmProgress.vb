@@ -57,7 +57,7 @@ Public Class FrmProgress
     Function Scriptline_count()
         Dim LC As Integer = 0
         For Each scrpt As String In ScriptLines
-            If String.IsNullOrWhiteSpace(scrpt) = True Or scrpt.ToUpper = "BLANK".ToUpper Then
+            If String.IsNullOrWhiteSpace(scrpt) = True Or scrpt.ToUpper = "BLANK" Then
                 Continue For
             Else
                 LC += 1
@@ -165,8 +165,7 @@ Public Class FrmProgress
         ' Check if the file exists at the specified path
         Try
             If File.Exists(filePath) Then
-                Dim new_wb As Workbook = Globals.ThisAddIn.Application.Workbooks.Open(filePath)
-                Return new_wb
+                Return Globals.ThisAddIn.Application.Workbooks.Open(filePath)
             Else
                 File_not_found_Msgbox(filePath)
                 Return Nothing
@@ -294,8 +293,7 @@ Public Class FrmProgress
             Dim TargetRange As Range = sh1XL(cellrange_targetcell)
             Dim VariableRange As Range = sh2XL(cellrange_variablecell)
             ' GoalSeek returns False when it cannot reach the target value.
-            If TargetRange.GoalSeek(Goal:=targetvalue, ChangingCell:=VariableRange) = False Then Return False
-            Return True
+            Return TargetRange.GoalSeek(Goal:=targetvalue, ChangingCell:=VariableRange)
         Catch ex As Exception
             Error_in_line_Msgbox(currentLine, ex)
             Return False
@@ -365,7 +363,6 @@ Public Class FrmProgress
         OKButton.Enabled = False
         Me.stop_launch = False
         Dim XL As excel.Application = Globals.ThisAddIn.Application
-        Dim LAUCHER_WB As Workbook = XL.ActiveWorkbook
         ' The active sheet at load time is taken as the script sheet, and every status is written
         ' to it.
         scriptSheet = XL.ActiveSheet
@@ -406,7 +403,7 @@ Public Class FrmProgress
                 ' Exit Try still runs Finally and then moves to the next line. A "BLANK" or
                 ' whitespace-only line, which Scriptline_count leaves out, neither advances the
                 ' counter nor gets a status.
-                If String.IsNullOrWhiteSpace(currentLine) OrElse currentLine.ToUpper = "BLANK".ToUpper Then
+                If String.IsNullOrWhiteSpace(currentLine) OrElse currentLine.ToUpper = "BLANK" Then
                     Exit Try
                 End If
                 UpdateProgress_start(Me.script_count, currentLine)
@@ -448,12 +445,12 @@ Public Class FrmProgress
                             End If
                             Exit Select
                         End If
-                        'WILL PROVIDE ESTIMT_PATH WORKBOOK AND STRUCT ASSIST NAME
-                        Dim WBK_name As String = parts(1).Trim()
-                        Dim struct2015_name As String = parts(2).Trim()
+                        'WILL PROVIDE THE CLOSE OPTION (Yes/No) AND THE INPUT SHEET NAME
+                        Dim close_option As String = parts(1).Trim()
+                        Dim sheet_name As String = parts(2).Trim()
                         ' Success is read from ThisAddIn.error_thrown after the launch completes,
                         ' not from a return value.
-                        Await ThisAddIn.Launch_StructAssist_from_sheet(Me.WBK, WBK_name, struct2015_name)
+                        Await ThisAddIn.Launch_StructAssist_from_sheet(Me.WBK, close_option, sheet_name)
                         If ThisAddIn.error_thrown = True Then
                             Me.Success_or_error(False, Me.current_execution_row)
                         Else
@@ -538,7 +535,7 @@ Public Class FrmProgress
                 Else
                     ' Jumps past the loop. The Finally block below still runs when GoTo leaves the
                     ' Try.
-                    GoTo A
+                    GoTo Script_End
                 End If
                 Await Task.Delay(200)
             Catch ex As Exception
@@ -561,6 +558,6 @@ Public Class FrmProgress
                 XL.ScreenUpdating = True
             End Try
         Next
-A:
+Script_End:
     End Function
 End Class
