@@ -9,31 +9,28 @@ Public Class Program_Controls
     Public Shared current_version_string As String = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build
 
     Public Shared Sub UPDATE_Program()
-        Dim no_autocheck = False
-        Check_for_Version_Online(no_autocheck)
+        Check_for_Version_Online(auto_check:=False)
     End Sub
 
     Public Shared Sub update_Program_occasionally()
-        Dim autocheck = True
         ' An unset Updatecheck holds the default Date, so the first call records today and always
         ' checks.
         If My.Settings.Updatecheck = #12:00:00 AM# Then
             My.Settings.Updatecheck = Today
             My.Settings.Save()
-            Check_for_Version_Online(autocheck)
+            Check_for_Version_Online(auto_check:=True)
             Exit Sub
         Else
             Dim lastcheckdate As Date = My.Settings.Updatecheck
 
             ' Abs also counts a clock moved back, so 11 days either way triggers a check.
             If Math.Abs(DateDiff(Microsoft.VisualBasic.DateInterval.Day, Today, lastcheckdate)) > 10 Then
-                Check_for_Version_Online(autocheck)
+                Check_for_Version_Online(auto_check:=True)
             End If
         End If
     End Sub
 
     Public Shared Sub Check_for_Version_Online(auto_check As Boolean)
-        Dim local_program_name = Program_name
         Dim local_version = My.Application.Info.Version
         Dim apps As List(Of AppDefinition)
         Try
@@ -41,23 +38,21 @@ Public Class Program_Controls
         Catch ex As Exception
             ' A feed that can't be read ends the check: silently when automatic, with its error
             ' when asked for.
-            If auto_check = False Then MsgBox("Error Occurred : " & ex.Message, MsgBoxStyle.Critical, local_program_name)
+            If auto_check = False Then MsgBox("Error Occurred : " & ex.Message, MsgBoxStyle.Critical, Program_name)
             Exit Sub
         End Try
         For Each Program In apps
             ' Option Compare Text makes this name match case-insensitive.
-            If Program.Name = local_program_name Then
-                Dim parsedVersion As Version = Nothing
-                If Version.TryParse(Program.Version, parsedVersion) Then
-                    Dim latest_version As Version = parsedVersion
+            If Program.Name = Program_name Then
+                Dim latest_version As Version = Nothing
+                If Version.TryParse(Program.Version, latest_version) Then
                     ' A three-part feed version compares below the same four-part local version,
                     ' because its missing revision counts as lower.
                     If latest_version > local_version Then
-                        Dim mbox = MsgBox("A New version " & Program.Version & " of " & local_program_name & " is available. " & vbNewLine & "Do you want to update your Program?", vbInformation + vbYesNo, local_program_name)
+                        Dim mbox = MsgBox("A New version " & Program.Version & " of " & Program_name & " is available. " & vbNewLine & "Do you want to update your Program?", vbInformation + vbYesNo, Program_name)
                         If mbox = MsgBoxResult.Yes Then
-                            MsgBox("Kindly close all the windows/programs before updating via zalmeRo Application Manager.", vbInformation, local_program_name)
+                            MsgBox("Kindly close all the windows/programs before updating via zalmeRo Application Manager.", vbInformation, Program_name)
                             Dim si As New ProcessStartInfo()
-                            Dim p As New Process
                             si.UseShellExecute = True
                             si.FileName = zalmeRo_Application_Manager
                             si.WindowStyle = ProcessWindowStyle.Normal
@@ -67,15 +62,14 @@ Public Class Program_Controls
                             Try
                                 Process.Start(si)
                             Catch ex As System.ComponentModel.Win32Exception
-                                MsgBox("Error Occurred : " & ex.Message, MsgBoxStyle.Critical, local_program_name)
+                                MsgBox("Error Occurred : " & ex.Message, MsgBoxStyle.Critical, Program_name)
                             End Try
                         End If
                     Else
                         ' Automatic checks stay silent when up to date; this method saves the
                         ' check date only here.
-                        If auto_check = True Then
-                        Else
-                            MsgBox(local_program_name & "'s Current Version is: " & current_version_string & " and is up-to-date.", vbInformation, local_program_name)
+                        If auto_check = False Then
+                            MsgBox(Program_name & "'s Current Version is: " & current_version_string & " and is up-to-date.", vbInformation, Program_name)
                         End If
                         My.Settings.Updatecheck = Today
                         My.Settings.Save()
