@@ -100,10 +100,8 @@ Public Class Script_Generator
 
 
                     Dim app As Excel.Application = Globals.ThisAddIn.Application
-                    Dim openwb As Excel.Workbook = Nothing
                     Try
-                        openwb = app.Workbooks.Open(selectedFilePath)
-                        Command_workbook = openwb
+                        Command_workbook = app.Workbooks.Open(selectedFilePath)
                         ' Opening a workbook brings Excel forward, so focus is returned to the
                         ' dialog.
                         Me.Focus()
@@ -141,18 +139,18 @@ Public Class Script_Generator
     Private Sub LoadOpenWorkbookSheetsToComboBox(selectedCommand As String, combobox As ComboBox)
         ' Clear existing items from the combo boxes
         ' Get the workbook to list
-        Dim activeWorkbook = If(combobox Is cmbScriptingSheet, main_Workbook, Command_workbook)
+        Dim workbook = If(combobox Is cmbScriptingSheet, main_Workbook, Command_workbook)
         combobox.Items.Clear()
         If selectedCommand = "LAUNCH_STRUCTAssist" Then
             ' Loop through the worksheets and load only those starting with the input prefix
-            For Each worksheet As Excel.Worksheet In activeWorkbook.Sheets
+            For Each worksheet As Excel.Worksheet In workbook.Sheets
                 ' The prefix match is case-insensitive.
                 If worksheet.Name.StartsWith(My.Settings.INPUT_Prefix, StringComparison.OrdinalIgnoreCase) Then
                     combobox.Items.Add(worksheet.Name)
                 End If
             Next
         Else
-            For Each worksheet As Excel.Worksheet In activeWorkbook.Sheets
+            For Each worksheet As Excel.Worksheet In workbook.Sheets
                 combobox.Items.Add(worksheet.Name)
             Next
         End If
@@ -294,11 +292,11 @@ Public Class Script_Generator
         If TypeOf Cell_rangeSelect Is Excel.Range Then
             If Cell_rangeSelect.cells.count = 1 Then
                 Dim Cell_range As Excel.Range = Cell_rangeSelect
-                Dim Cell_Cell_Rangeaddress As String = Cell_range.Address(False, False, Excel.XlReferenceStyle.xlA1)
-                Cell_Rangeaddress = Cell_range.Worksheet.Name & " > " & Cell_Cell_Rangeaddress
+                Dim Cell_address As String = Cell_range.Address(False, False, Excel.XlReferenceStyle.xlA1)
+                Cell_Rangeaddress = Cell_range.Worksheet.Name & " > " & Cell_address
 
                 If selectedCommand = "INPUT_VALUE" Then
-                    Dim Data As Object = app.InputBox("Enter the value to be added in cell " & Cell_Cell_Rangeaddress, My.Settings.App_Name & ": Input Required")
+                    Dim Data As Object = app.InputBox("Enter the value to be added in cell " & Cell_address, My.Settings.App_Name & ": Input Required")
                     If Data IsNot Nothing And Not TypeOf Data Is Boolean AndAlso Not String.IsNullOrWhiteSpace(Data.ToString()) Then
                         ' Example: "INPUT_VALUE > Calc > C4 > 250".
                         script = cmbSelectedCommand.SelectedItem.ToString() & " > " & Cell_Rangeaddress & " > " & Data
@@ -343,11 +341,11 @@ Public Class Script_Generator
         If TypeOf Cell_rangeSelect Is Excel.Range Then
             If Cell_rangeSelect.cells.count = 1 Then
                 Dim Cell_range As Excel.Range = Cell_rangeSelect
-                Dim Cell_Cell_Rangeaddress As String = Cell_range.Address(False, False, Excel.XlReferenceStyle.xlA1)
-                Cell_Rangeaddress = Cell_range.Worksheet.Name & " > " & Cell_Cell_Rangeaddress
+                Dim Cell_address As String = Cell_range.Address(False, False, Excel.XlReferenceStyle.xlA1)
+                Cell_Rangeaddress = Cell_range.Worksheet.Name & " > " & Cell_address
 
                 If selectedCommand = "GOAL_SEEK" Then
-                    Dim Data As Object = app.InputBox("Enter the value to be Set for Goal Seek for : " & Cell_Cell_Rangeaddress, My.Settings.App_Name & ": Input Required")
+                    Dim Data As Object = app.InputBox("Enter the value to be Set for Goal Seek for : " & Cell_address, My.Settings.App_Name & ": Input Required")
                     If Data IsNot Nothing And Not TypeOf Data Is Boolean AndAlso Not String.IsNullOrWhiteSpace(Data.ToString()) Then
                         script = cmbSelectedCommand.SelectedItem.ToString() & " > " & Cell_Rangeaddress & " > " & Data
                         Message = "Select a single Cell to be changed for Goal Seek : "
@@ -424,7 +422,6 @@ Public Class Script_Generator
     End Sub
 
     Private Sub BtnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
-        Dim app As Excel.Application = Globals.ThisAddIn.Application
         Dim workbook As Excel.Workbook = main_Workbook
         Dim sheet As Excel.Worksheet = Nothing
         Dim sheetname = cmbScriptingSheet.SelectedItem.ToString()
@@ -521,11 +518,9 @@ Public Class Script_Generator
     End Sub
 
     Private Sub CmbScriptingSheet_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbScriptingSheet.SelectedIndexChanged
-        Dim activeWorkbook As Excel.Workbook = main_Workbook
-
         Dim activesheet As Excel.Worksheet = Nothing
         Try
-            activesheet = activeWorkbook.Sheets(cmbScriptingSheet.Text)
+            activesheet = main_Workbook.Sheets(cmbScriptingSheet.Text)
             activesheet.Activate()
             ' Switching the scripting sheet replaces the preview with that sheet's script,
             ' dropping unsaved commands.
@@ -570,9 +565,9 @@ Public Class Script_Generator
                 Else
                     consecutiveEmptyCount = 0
 
-                    If cellString.ToUpper() = "START".ToUpper() Then
+                    If cellString.ToUpper() = "START" Then
                         command_Read.Add(cellString)
-                    ElseIf cellString.ToUpper() = "END".ToUpper() Then
+                    ElseIf cellString.ToUpper() = "END" Then
                         ' END is not added, because OK appends a fresh one.
                         script_ended = True
                         Exit While
